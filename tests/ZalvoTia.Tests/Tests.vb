@@ -1,0 +1,142 @@
+Public Module Tests
+
+    Private Sub Seed()
+        Exec("INSERT INTO Countries (CountryID, CountryName) VALUES (@p0, @p1)", 1, "Czech Republic")
+        Exec("INSERT INTO tv (TvID, CountryID, TvName, TvUrl) VALUES (@p0, @p1, @p2, @p3)", 1, 1, "Prague One", "x")
+        Exec("INSERT INTO radio (RadioID, CountryID, RadioName, RadioUrl) VALUES (@p0, @p1, @p2, @p3)", 1, 1, "Radio Bohemia", "y")
+    End Sub
+
+    Public Sub TestWindowOpensAtLastSizeWithTreesFilled()
+        Seed()
+        Exec("INSERT INTO userchannels (ChannelName, ChannelUrl) VALUES (@p0, @p1)", "Mine", "http://mine.example/")
+        Exec("UPDATE LastSize SET LastWidth = @p0, LastHeight = @p1, LastX = @p2, LastY = @p3", 700, 500, 30, 20)
+        Dim f As frmTV = Start()
+        Equal(New Drawing.Rectangle(30, 20, 700, 500), f.Bounds)
+        Equal("Prague One", f.tree1.Nodes(0).Nodes(0).Text)
+        Equal("Radio Bohemia", f.tree2.Nodes(0).Nodes(0).Text)
+        Equal("Mine", f.tree3.Nodes(0).Text)
+        Equal("http://www.media-updates.example/downloads/welcome.wmv", f.wmp1.URL)
+        Equal(60000, f.Timer1.Interval)
+    End Sub
+
+    Public Sub TestMyChannelsAddEditPlayDelete()
+        Dim f As frmTV = Start()
+        Answer(Sub(d As frmAddChannel)
+                   Equal("", d.txtName.Text)
+                   d.txtName.Text = "Mine"
+                   d.txtUrl.Text = "http://mine.example/a"
+                   d.btnSave.PerformClick()
+               End Sub)
+        f.cnmnuAdd.PerformClick()
+        f.TabControl1.SelectedTab = f.TabPage3
+        f.tree3.SelectedNode = f.tree3.Nodes(0)
+        Equal("http://mine.example/a", f.wmp1.URL)
+
+        Answer(Sub(d As frmAddChannel)
+                   Equal("Mine", d.txtName.Text)
+                   Equal("http://mine.example/a", d.txtUrl.Text)
+                   d.txtName.Text = "Mine 2"
+                   d.btnSave.PerformClick()
+               End Sub)
+        f.cnmnuEdit.PerformClick()
+        Equal("Mine 2", Exec("SELECT ChannelName FROM userchannels"))
+        Equal("Mine 2", f.tree3.Nodes(0).Text)
+
+        f.tree3.SelectedNode = f.tree3.Nodes(0)
+        Answer(Sub(m) m.DialogResult = DialogResult.No)
+        f.cnmnuDelete.PerformClick()
+        Equal(1, Exec("SELECT COUNT(*) FROM userchannels"))
+        Answer(Sub(m) m.DialogResult = DialogResult.Yes)
+        f.cnmnuDelete.PerformClick()
+        Equal(0, Exec("SELECT COUNT(*) FROM userchannels"))
+        Equal(0, f.tree3.Nodes.Count)
+    End Sub
+
+    Public Sub TestEmptyChannelNameSavesNothing()
+        Dim f As frmTV = Start()
+        Dim said As String = ""
+        Answer(Sub(d As frmAddChannel)
+                   d.txtUrl.Text = "http://mine.example/"
+                   d.btnSave.PerformClick()
+                   d.Close()
+               End Sub, Sub(m)
+                            said = MessageText(m)
+                            m.Close()
+                        End Sub)
+        f.cnmnuAdd.PerformClick()
+        Equal("Enter the channel's name and address", said)
+        Equal(0, Exec("SELECT COUNT(*) FROM userchannels"))
+    End Sub
+
+    Public Sub TestHideAndShowAll()
+        Seed()
+        Dim f As frmTV = Start()
+        f.tree1.SelectedNode = f.tree1.Nodes(0).Nodes(0)
+        f.mnuHideTv.PerformClick()
+        Equal(1, Exec("SELECT Hidden FROM tv"))
+        Equal(0, f.tree1.Nodes(0).Nodes.Count)
+        f.TabControl1.SelectedTab = f.TabPage2
+        f.tree2.SelectedNode = f.tree2.Nodes(0)
+        f.cnmnuHideRadio.PerformClick()
+        Equal(1, Exec("SELECT Hidden FROM Countries"))
+        Equal(0, f.tree2.Nodes.Count)
+
+        f.cnmnuShowRadio.PerformClick()
+        Equal(0, Exec("SELECT (SELECT SUM(Hidden) FROM Countries) + (SELECT SUM(Hidden) FROM tv) + (SELECT SUM(Hidden) FROM radio)"))
+        Equal("Prague One", f.tree1.Nodes(0).Nodes(0).Text)
+        Equal("Radio Bohemia", f.tree2.Nodes(0).Nodes(0).Text)
+    End Sub
+
+    Public Sub TestBackupAndRestoreCopyTheProgramsDatabase()
+        Dim f As frmTV = Start()
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(folder)
+        Environment.CurrentDirectory = folder
+        Exec("INSERT INTO userchannels (ChannelName, ChannelUrl) VALUES (@p0, @p1)", "Saved", "http://saved.example/")
+        Answer(Sub(d) d.AcceptButton.PerformClick())
+        f.mnuBackup.PerformClick()
+        Dim backup As String = IO.Path.Combine(folder, "zalvotia.dld")
+        Equal(Convert.ToBase64String(IO.File.ReadAllBytes(Db)), Convert.ToBase64String(IO.File.ReadAllBytes(backup)))
+
+        Exec("DELETE FROM userchannels")
+        Answer(Sub(d) d.AcceptButton.PerformClick(), Sub(m) m.DialogResult = DialogResult.Yes)
+        f.mnuRestore.PerformClick()
+        Equal("Saved", Exec("SELECT ChannelName FROM userchannels"))
+    End Sub
+
+    Public Sub TestResizeIsStoredInLastSize()
+        Dim f As frmTV = Start()
+        f.Bounds = New Drawing.Rectangle(50, 60, 640, 480)
+        CallProtected(f, "OnResizeEnd")
+        Equal("640 480 50 60", Exec("SELECT LastWidth || ' ' || LastHeight || ' ' || LastX || ' ' || LastY FROM LastSize"))
+    End Sub
+
+    Public Sub TestTrayMenuHideAndShowAndMinimise()
+        Dim f As frmTV = Start()
+        f.mnuTrayHide.PerformClick()
+        Equal(False, f.Visible)
+        f.mnuTrayShow.PerformClick()
+        WaitFor(Function() f.Visible)
+        f.WindowState = FormWindowState.Minimized
+        WaitFor(Function() Not f.Visible)
+    End Sub
+
+    Public Sub TestPlayerDoubleClickTogglesFullScreen()
+        Dim f As frmTV = Start()
+        CallProtected(f.wmp1, "OnDoubleClick")
+        Equal(True, f.wmp1.fullScreen)
+        CallProtected(f.wmp1, "OnDoubleClick")
+        Equal(False, f.wmp1.fullScreen)
+    End Sub
+
+    Public Sub TestAboutShowsNameAndVersion()
+        Dim f As frmTV = Start()
+        Dim text As String = ""
+        Answer(Sub(d As frmAbout)
+                   text = d.lblName.Text
+                   d.Close()
+               End Sub)
+        f.mnuAbout.PerformClick()
+        Equal("ZalvoTia 1.0.0.0", text)
+    End Sub
+End Module
