@@ -139,4 +139,72 @@ Public Module Tests
         f.mnuAbout.PerformClick()
         Equal("ZalvoTia 1.0.0.0", text)
     End Sub
+
+    Private Function Update(ByVal f As frmTV) As String
+        Dim said As String = ""
+        Answer(Sub(m)
+                   said = MessageText(m)
+                   m.Close()
+               End Sub)
+        f.mnuUpdate.PerformClick()
+        Return said
+    End Function
+
+    Public Sub TestUpdateReplacesTheListsAndChannelsPlayDecoded()
+        Seed()
+        Dim f As frmTV = Start()
+        Equal("Channels list was updated successfully", Update(f))
+        Equal(3, Exec("SELECT COUNT(*) FROM tv"))
+        Equal("Austria Czech Republic Slovakia", String.Join(" ", f.tree1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
+        Equal("Austria Czech Republic", String.Join(" ", f.tree2.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)))
+        Equal(1, Exec("SELECT COUNT(*) FROM Countries WHERE CountryName = @p0", "Czech Republic"))
+
+        f.tree1.SelectedNode = f.tree1.Nodes(1).Nodes(0)
+        Equal("mms://tv.example.cz/prague-one", f.wmp1.URL)
+        f.TabControl1.SelectedTab = f.TabPage2
+        f.tree2.SelectedNode = f.tree2.Nodes(0).Nodes(0)
+        Equal("http://radio.example.at/alps.mp3", f.wmp1.URL)
+    End Sub
+
+    Public Sub TestUpdateWithoutTheServerKeepsTheLists()
+        Seed()
+        Dim f As frmTV = Start()
+        Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
+        Try
+            Equal("Connection problem. Try again later", Update(f))
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+        End Try
+        Equal("Prague One", Exec("SELECT TvName FROM tv"))
+        Equal("Radio Bohemia", f.tree2.Nodes(0).Nodes(0).Text)
+    End Sub
+
+    Public Sub TestBannerAndItsLinkComeFromTheServer()
+        bannerlink = Nothing
+        Dim f As frmTV = Start()
+        WaitFor(Function() bannerlink IsNot Nothing AndAlso f.PictureBox1.Image IsNot Nothing)
+        Equal("http://www.media-updates.example/", bannerlink.Trim())
+    End Sub
+
+    Public Sub TestRegistrationNeedsACodeAndTheServerRefusesIt()
+        Dim f As frmTV = Start()
+        Dim said As New List(Of String)
+        Answer(Sub(d As frmReg)
+                   d.btnRegister.PerformClick()
+                   d.txtCode.Text = "1234-5678"
+                   d.btnRegister.PerformClick()
+                   d.Close()
+               End Sub, Sub(m)
+                            said.Add(MessageText(m))
+                            m.Close()
+                        End Sub, Sub(m)
+                                     said.Add(MessageText(m))
+                                     m.Close()
+                                 End Sub)
+        f.mnuRegister.PerformClick()
+        Equal("Enter the registration code|The registration code was refused", String.Join("|", said))
+        Equal(False, SuccessReg)
+        Equal(True, f.mnuRegister.Visible)
+    End Sub
 End Module
