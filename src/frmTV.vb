@@ -25,6 +25,7 @@ Public Class frmTV
         Call StartThreadLink()
 
         strConnection = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\zalvotia.dld;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+        CheckLice()
 
 
         welcome()

@@ -9,6 +9,17 @@ Module Harness
 
     <STAThread()> _
     Sub Main(ByVal args() As String)
+        If args.Length > 0 Then
+            ' As its own process: starts the program, closes frmReg when it opens and, with --update, updates the channels.
+            Answer(Sub(d)
+                       Console.WriteLine(d.Name)
+                       d.Close()
+                   End Sub)
+            Dim f As frmTV = Start()
+            If args(0) = "--update" Then f.mnuUpdate.PerformClick()
+            Console.WriteLine("still running")
+            Environment.Exit(3)
+        End If
         Dim passed As Integer, failed As Integer
         For Each m As Reflection.MethodInfo In GetType(Tests).GetMethods()
             If Not m.Name.StartsWith("Test") Then Continue For

@@ -205,6 +205,62 @@ Public Module Tests
         f.mnuRegister.PerformClick()
         Equal("Enter the registration code|The registration code was refused", String.Join("|", said))
         Equal(False, SuccessReg)
-        Equal(True, f.mnuRegister.Visible)
+        Equal(True, f.mnuRegister.Available)
+    End Sub
+
+    Private Function Registry(ByVal key As String, ByVal name As String) As Object
+        Return Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\" & key).GetValue(name)
+    End Function
+
+    Public Sub TestFirstStartMakesASerialAndShowsTheTrialTitle()
+        Dim f As frmTV = Start()
+        Equal("ZalvoTia, trial version, expired in 5 days", f.Text)
+        Dim serial As String = Exec("SELECT Srl FROM Lice")
+        Equal(True, serial.Length >= 21 AndAlso serial.All(Function(c) Char.IsDigit(c)))
+        Equal(0, Exec("SELECT Times FROM Lice"))
+        Equal(1, Registry("RGG", "RGG1"))
+    End Sub
+
+    Public Sub TestEachNewDayCountsOneTrialDay()
+        Start().Dispose()
+        Exec("UPDATE Lice SET Date = @p0", Date.Today.AddDays(-1))
+        Start().Dispose()
+        Equal(1, Exec("SELECT Times FROM Lice"))
+        Equal(2, Registry("RST", "RST1"))
+        Dim f As frmTV = Start()
+        Equal(1, Exec("SELECT Times FROM Lice"))
+        Equal(2, Registry("RST", "RST1"))
+        Equal("ZalvoTia, trial version, expired in 4 days", f.Text)
+    End Sub
+
+    ' Runs the program as its own process with a registry of its own, as far as args take it (see Harness.Main).
+    Private Function RunOwnProcess(ByVal args As String, ByVal proxy As String, ByVal home As String) As String
+        IO.Directory.CreateDirectory(IO.Path.Combine(home, ".mono/registry/CurrentUser/software/microsoft"))
+        Dim info As New ProcessStartInfo("mono", """" & Reflection.Assembly.GetExecutingAssembly().Location & """ " & args)
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        info.EnvironmentVariables("HOME") = home
+        info.EnvironmentVariables("http_proxy") = proxy
+        Dim p As Process = Process.Start(info)
+        Dim output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return output.Trim() & " exit " & p.ExitCode
+    End Function
+
+    Public Sub TestTrialOverShowsRegisterAndEnds()
+        Dim home As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Equal("still running exit 3", RunOwnProcess("--start", Environment.GetEnvironmentVariable("http_proxy"), home))
+        Exec("UPDATE Lice SET Times = @p0, Date = @p1", 6, Date.Today.AddDays(-1))
+        Equal("frmReg exit 0", RunOwnProcess("--start", Environment.GetEnvironmentVariable("http_proxy"), home))
+    End Sub
+
+    Public Sub TestLockedSerialClearsTheLicenceAndExpiresTheTrial()
+        Start().Dispose()
+        Dim serial As String = Exec("SELECT Srl FROM Lice")
+        Dim home As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Equal("frmReg exit 0", RunOwnProcess("--update", Environment.GetEnvironmentVariable("locked_proxy"), home))
+        Equal(1, Exec("SELECT COUNT(*) FROM Lice WHERE Srl <> @p0", serial))
+        Dim rgg As String = IO.File.ReadAllText(IO.Path.Combine(home, ".mono/registry/CurrentUser/software/microsoft/rgg/values.xml"))
+        Equal(True, rgg.Contains(">2<"))
     End Sub
 End Module
