@@ -233,6 +233,14 @@ Public Module Tests
         Equal("ZalvoTia, trial version, expired in 4 days", f.Text)
     End Sub
 
+    Public Sub TestRegisteredCopyShowsRegisteredTitle()
+        Start().Dispose()
+        Exec("UPDATE Lice SET Reg = @p0", "2135479017814532517")
+        Dim f As frmTV = Start()
+        Equal("ZalvoTia, registered", f.Text)
+        Equal(False, f.mnuRegister.Available)
+    End Sub
+
     ' Runs the program as its own process with a registry of its own, as far as args take it (see Harness.Main).
     Private Function RunOwnProcess(ByVal args As String, ByVal proxy As String, ByVal home As String) As String
         IO.Directory.CreateDirectory(IO.Path.Combine(home, ".mono/registry/CurrentUser/software/microsoft"))
