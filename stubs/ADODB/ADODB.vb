@@ -67,7 +67,6 @@ Public Class Fields
 
     Default Public ReadOnly Property Item(ByVal name As String) As Field
         Get
-            If Not rs.Row.Table.Columns.Contains(name) Then Throw New IndexOutOfRangeException("Item cannot be found in the collection corresponding to the requested name or ordinal: " & name)
             Return New Field(rs, name)
         End Get
     End Property
