@@ -48,11 +48,7 @@ Public Class Field
         End Get
         Set(ByVal v As Object)
             Dim column As DataColumn = rs.Row.Table.Columns(name)
-            If v Is Nothing OrElse v Is DBNull.Value Then
-                rs.Row(column) = DBNull.Value
-            Else
-                rs.Row(column) = Convert.ChangeType(v, column.DataType)
-            End If
+            rs.Row(column) = Convert.ChangeType(v, column.DataType)
             If Not rs.changed.Contains(column.ColumnName) Then rs.changed.Add(column.ColumnName)
         End Set
     End Property
