@@ -352,7 +352,7 @@ Public Class frmTV
         f1 = ofd1.FileName
         If f1 = "" Then Exit Sub
 
-        If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "en-US" Then ret = MessageBox.Show("Are you sure to copy '" & f1 & "' to '" & Application.StartupPath & "\zalvotia.dld'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If Not {"cs-CZ", "ru-RU"}.Contains(Threading.Thread.CurrentThread.CurrentUICulture.ToString) Then ret = MessageBox.Show("Are you sure to copy '" & f1 & "' to '" & Application.StartupPath & "\zalvotia.dld'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "cs-CZ" Then ret = MessageBox.Show("Určitě chcete zkopírovat  '" & f1 & "' do '" & Application.StartupPath & "\zalvotia.dld'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "ru-RU" Then ret = MessageBox.Show("Хотите скопировать  '" & f1 & "' в '" & Application.StartupPath & "\zalvotia.dld'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If ret = Windows.Forms.DialogResult.No Then Exit Sub
@@ -435,7 +435,7 @@ Public Class frmTV
     End Sub
 
     Private Sub tree1_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tree1.AfterSelect
-        If tree1.SelectedNode.Nodes.Count > 0 Then Exit Sub
+        If tree1.SelectedNode.Parent Is Nothing Then Exit Sub
         Dim rsTv As New ADODB.Recordset
         Dim SQL As String = ""
         cnOpen()
@@ -451,7 +451,7 @@ Public Class frmTV
     End Sub
 
     Private Sub tree2_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tree2.AfterSelect
-        If tree2.SelectedNode.Nodes.Count > 0 Then Exit Sub
+        If tree2.SelectedNode.Parent Is Nothing Then Exit Sub
         Dim rsRadio As New ADODB.Recordset
         Dim SQL As String = ""
         cnOpen()
@@ -503,9 +503,10 @@ Public Class frmTV
             Dim x As New frmAddChannel
             x.ShowDialog()
             tree3_fill()
-            AddChannel = True
         Catch ex As Exception
 
+        Finally
+            AddChannel = True
         End Try
 
 
@@ -514,7 +515,7 @@ Public Class frmTV
     Private Sub DeleteUserChannel()
         Dim ret As DialogResult
         Try
-            If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "en-US" Then ret = MessageBox.Show("Are you sure to delete '" & tree3.SelectedNode.Text & "' channel?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            If Not {"cs-CZ", "ru-RU"}.Contains(Threading.Thread.CurrentThread.CurrentUICulture.ToString) Then ret = MessageBox.Show("Are you sure to delete '" & tree3.SelectedNode.Text & "' channel?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "cs-CZ" Then ret = MessageBox.Show("Chcete odstranit kanál '" & tree3.SelectedNode.Text & "'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If Threading.Thread.CurrentThread.CurrentUICulture.ToString = "ru-RU" Then ret = MessageBox.Show("Хотите удалить канал '" & tree3.SelectedNode.Text & "'?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If ret = Windows.Forms.DialogResult.No Then Exit Sub
@@ -581,6 +582,7 @@ Public Class frmTV
 
         objReader = New System.IO.StreamReader(objSR, objEnc)
         Dim stredni As String = objReader.ReadToEnd()
+        objResponse.Close()
         values = Split(stredni, "<br>")
         Dim action As String = ""
         Dim value As String = ""
@@ -804,7 +806,7 @@ Public Class frmTV
         Try
 
 
-            If tree1.SelectedNode.Nodes.Count > 0 Then
+            If tree1.SelectedNode.Parent Is Nothing Then
 
                 SQL = ""
                 rs = New ADODB.Recordset
@@ -923,7 +925,7 @@ Public Class frmTV
         Dim SQL As String
         Try
 
-            If tree2.SelectedNode.Nodes.Count > 0 Then
+            If tree2.SelectedNode.Parent Is Nothing Then
 
                 SQL = ""
                 rs = New ADODB.Recordset
@@ -980,6 +982,7 @@ Public Class frmTV
     End Sub
 
     Private threadlink() As Threading.Thread = New Threading.Thread(1) {}
+    Private bannerError As String
 
     Public Sub StartThreadLink()
         threadlink(0) = New System.Threading.Thread(AddressOf getBannerLink)
@@ -992,7 +995,7 @@ Public Class frmTV
 
         Try
 
-            PictureBox1.ImageLocation = "http://www.media-updates.example/downloads/banner.jpg"
+            PictureBox1.BeginInvoke(New MethodInvoker(Sub() PictureBox1.ImageLocation = "http://www.media-updates.example/downloads/banner.jpg"))
 
             Dim objRequest As System.Net.WebRequest
             Dim objResponse As System.Net.WebResponse
@@ -1007,9 +1010,11 @@ Public Class frmTV
 
             objReader = New System.IO.StreamReader(objSR, objEnc)
             bannerlink = objReader.ReadToEnd()
+            objResponse.Close()
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message)
+            If ex.Message <> bannerError Then PictureBox1.BeginInvoke(New MethodInvoker(Sub() MessageBox.Show(ex.Message)))
+            bannerError = ex.Message
         End Try
 
     End Sub

@@ -75,6 +75,11 @@ Public Module Tests
         f.mnuHideTv.PerformClick()
         Equal(1, Exec("SELECT Hidden FROM tv"))
         Equal(0, f.tree1.Nodes(0).Nodes.Count)
+        f.wmp1.URL = ""
+        f.tree1.SelectedNode = f.tree1.Nodes(0)
+        Equal("", f.wmp1.URL)
+        f.mnuHideTv.PerformClick()
+        Equal(0, f.tree1.Nodes.Count)
         f.TabControl1.SelectedTab = f.TabPage2
         f.tree2.SelectedNode = f.tree2.Nodes(0)
         f.cnmnuHideRadio.PerformClick()
@@ -99,8 +104,15 @@ Public Module Tests
         Equal(Convert.ToBase64String(IO.File.ReadAllBytes(Db)), Convert.ToBase64String(IO.File.ReadAllBytes(backup)))
 
         Exec("DELETE FROM userchannels")
-        Answer(Sub(d) d.AcceptButton.PerformClick(), Sub(m) m.DialogResult = DialogResult.Yes)
+        Dim said As String = ""
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("de-DE")
+        Answer(Sub(d) d.AcceptButton.PerformClick(), Sub(m)
+                                                          said = MessageText(m)
+                                                          m.DialogResult = DialogResult.Yes
+                                                      End Sub)
         f.mnuRestore.PerformClick()
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+        Equal(True, said.StartsWith("Are you sure to copy"))
         Equal("Saved", Exec("SELECT ChannelName FROM userchannels"))
     End Sub
 
@@ -182,9 +194,34 @@ Public Module Tests
 
     Public Sub TestBannerAndItsLinkComeFromTheServer()
         bannerlink = Nothing
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim f As frmTV = Start()
         WaitFor(Function() bannerlink IsNot Nothing AndAlso f.PictureBox1.Image IsNot Nothing)
+        Control.CheckForIllegalCrossThreadCalls = False
         Equal("http://www.media-updates.example/", bannerlink.Trim())
+    End Sub
+
+    Public Sub TestBannerFailureIsToldOnceNotEveryMinute()
+        Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
+        Dim boxes As Integer
+        Answer(Sub(m)
+                   boxes += 1
+                   m.Close()
+               End Sub, Sub(m)
+                            boxes += 1
+                            m.Close()
+                        End Sub)
+        Try
+            Dim f As frmTV = Start()
+            WaitFor(Function() boxes = 1)
+            f.StartThreadLink()
+            Dim until As Date = Date.Now.AddSeconds(2)
+            WaitFor(Function() Date.Now > until)
+        Finally
+            Net.WebRequest.DefaultWebProxy = proxy
+        End Try
+        Equal(1, boxes)
     End Sub
 
     Public Sub TestRegistrationNeedsACodeAndTheServerRefusesIt()
