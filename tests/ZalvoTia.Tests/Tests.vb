@@ -205,13 +205,11 @@ Public Module Tests
         Dim proxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
         Dim boxes As Integer
-        Answer(Sub(m)
-                   boxes += 1
-                   m.Close()
-               End Sub, Sub(m)
-                            boxes += 1
-                            m.Close()
-                        End Sub)
+        Dim count As Action(Of Form) = Sub(m)
+                                           boxes += 1
+                                           m.Close()
+                                       End Sub
+        Answer(count, count)
         Try
             Dim f As frmTV = Start()
             WaitFor(Function() boxes = 1)
