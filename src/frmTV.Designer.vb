@@ -2,7 +2,7 @@
 Partial Class frmTV
     Inherits System.Windows.Forms.Form
 
-    'Form irpymá metodu Dispose, který odstraòuje seznam souèástí.
+    'Form přepisuje metodu Dispose, která odstraňuje seznam součástí.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -14,11 +14,11 @@ Partial Class frmTV
         End Try
     End Sub
 
-    'Je vyžadován Návrháøem formuláøù systému Windows
+    'Je vyžadován Návrhářem formulářů systému Windows
     Private components As System.ComponentModel.IContainer
 
-    'Poznámka: Následující procedura je vyžadována Návrháøem formuláøù
-    'Lze ji upravovat pouze pomocí Návrháøe formuláøù.  Neupravujte ji v editoru kódu.
+    'Poznámka: Následující procedura je vyžadována Návrhářem formulářů
+    'Lze ji upravovat pouze pomocí Návrháře formulářů.  Neupravujte ji v editoru kódu.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
