@@ -586,7 +586,7 @@ Public Class frmTV
         values = Split(stredni, "<br>")
         Dim action As String = ""
         Dim value As String = ""
-        Dim values3() As String
+        Dim parts() As String
         Dim ii As Integer = 0
         Dim i As Integer
 
@@ -633,10 +633,10 @@ Public Class frmTV
                         value = values(ii)
                         If value = "Tv" Then Exit Do
 
-                        values3 = Split(value, ";")
+                        parts = Split(value, ";")
                         rsC.AddNew()
-                        rsC.Fields("CountryID").Value = values3(0)
-                        rsC.Fields("CountryName").Value = values3(1)
+                        rsC.Fields("CountryID").Value = parts(0)
+                        rsC.Fields("CountryName").Value = parts(1)
                         rsC.Update()
                         ii = ii + 1
                     Loop
@@ -644,7 +644,7 @@ Public Class frmTV
                     rsC.Close()
 
 
-                    i = ii - 1 ' sem
+                    i = ii - 1
 
                 End If
 
@@ -672,19 +672,19 @@ Public Class frmTV
                         value = values(ii)
                         If value = "Radio" Then Exit Do
 
-                        values3 = Split(value, ";")
+                        parts = Split(value, ";")
                         rs.AddNew()
-                        rs.Fields("TvID").Value = values3(0)
-                        rs.Fields("CountryID").Value = values3(1)
-                        rs.Fields("TvName").Value = values3(2)
-                        rs.Fields("TvUrl").Value = values3(3)
+                        rs.Fields("TvID").Value = parts(0)
+                        rs.Fields("CountryID").Value = parts(1)
+                        rs.Fields("TvName").Value = parts(2)
+                        rs.Fields("TvUrl").Value = parts(3)
                         rs.Update()
                         ii = ii + 1
                     Loop
 
                     rs.Close()
 
-                    i = ii - 1 ' sem
+                    i = ii - 1
                 End If
 
 
@@ -711,12 +711,12 @@ Public Class frmTV
                         value = values(ii)
                         If value = "End" Then Exit Do
 
-                        values3 = Split(value, ";")
+                        parts = Split(value, ";")
                         rsr.AddNew()
-                        rsr.Fields("RadioID").Value = values3(0)
-                        rsr.Fields("CountryID").Value = values3(1)
-                        rsr.Fields("RadioName").Value = values3(2)
-                        rsr.Fields("RadioUrl").Value = values3(3)
+                        rsr.Fields("RadioID").Value = parts(0)
+                        rsr.Fields("CountryID").Value = parts(1)
+                        rsr.Fields("RadioName").Value = parts(2)
+                        rsr.Fields("RadioUrl").Value = parts(3)
                         rsr.Update()
                         ii = ii + 1
 
