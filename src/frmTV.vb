@@ -1024,9 +1024,8 @@ Public Class frmTV
         Dim link As String = If(bannerlink, "").Trim()
         If Not Uri.IsWellFormedUriString(link, UriKind.Absolute) OrElse Not link.StartsWith("http", StringComparison.OrdinalIgnoreCase) Then Exit Sub
         Dim sIE As String = "c:/program files/internet explorer/iexplore """ & link & """"
-        Dim tskid As Integer
         Try
-            tskid = Shell(sIE, AppWinStyle.NormalFocus)
+            Shell(sIE, AppWinStyle.NormalFocus)
         Catch ex As Exception
         End Try
 
@@ -1045,8 +1044,6 @@ Public Class frmTV
         Dim key As String = "74995456532423365688619564839264929369239692364926346230002372242342323238743666364346873499239923936992359593349344934934934987436836426341266262632493247394592364346565"
         Dim t As String
 
-        Dim part As String
-
         Dim i As Integer
 
         If dum = True Then
@@ -1057,11 +1054,9 @@ Public Class frmTV
             Next
         Else
 
-            part = s
-
-            For i = 1 To Len(part)
-                t = t & Chr(Asc(Mid(part, i, 1)) Xor Asc(Mid(key, i, 1)))
-                If i >= Len(part) Then Exit For
+            For i = 1 To Len(s)
+                t = t & Chr(Asc(Mid(s, i, 1)) Xor Asc(Mid(key, i, 1)))
+                If i >= Len(s) Then Exit For
             Next
 
         End If
